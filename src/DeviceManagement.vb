@@ -78,9 +78,7 @@ Friend Class DeviceManagement
         Dim header As DEV_BROADCAST_HDR = CType(Marshal.PtrToStructure(m.LParam, GetType(DEV_BROADCAST_HDR)), DEV_BROADCAST_HDR)
 
         If header.dbch_devicetype = DBT_DEVTYP_DEVICEINTERFACE Then
-            Dim deviceNameLength As Integer = (header.dbch_size - DEV_BROADCAST_NAME_OFFSET) \ 2
-            Dim deviceName As String = Marshal.PtrToStringUni(New IntPtr(m.LParam.ToInt64 + DEV_BROADCAST_NAME_OFFSET), deviceNameLength)
-            deviceName = deviceName.Split(ChrW(0))(0)
+            Dim deviceName As String = Marshal.PtrToStringUni(New IntPtr(m.LParam.ToInt64 + DEV_BROADCAST_NAME_OFFSET))
             Return String.Compare(deviceName, devicePathName, True) = 0
         End If
         Return False

@@ -4,8 +4,6 @@ Option Explicit On
 
 Friend Module HidApiDeclarations
 
-    Public Const HIDP_STATUS_SUCCESS As Integer = &H110000
-
     <StructLayout(LayoutKind.Sequential)> Public Structure HIDD_ATTRIBUTES
         Dim Size As Integer
         Dim VendorID As Short
