@@ -167,16 +167,19 @@ Friend Class frmMain
                     frmMain.DefInstance.cboProductId.Items.Clear()
                     If Not (HIDHandle = 0) Then
                         Call CloseHandle(HIDHandle)
+                        HIDHandle = 0
                     End If
 
                     'Device has to reregister with windows and disable the Device
                     If Not (ReadHandle = 0) Then
                         Call CloseHandle(ReadHandle)
+                        ReadHandle = 0
                     End If
 
                     'Device has to reregister with windows and disable the Device
                     If Not (WriteHandle = 0) Then
                         Call CloseHandle(WriteHandle)
+                        WriteHandle = 0
                     End If
                     ' frmMy is this form once Load has run. Clearing the flag makes the next send
                     ' search for the device again.
@@ -187,17 +190,22 @@ Friend Class frmMain
                     'Device has to reregister with windows and disable the HID
                     If Not (HIDHandle = 0) Then
                         Call CloseHandle(HIDHandle)
+                        HIDHandle = 0
                     End If
 
                     'Device has to reregister with windows and disable the HID
                     If Not (ReadHandle = 0) Then
                         Call CloseHandle(ReadHandle)
+                        ReadHandle = 0
                     End If
 
                     'Device has to reregister with windows and disable the HID
                     If Not (WriteHandle = 0) Then
                         Call CloseHandle(WriteHandle)
+                        WriteHandle = 0
                     End If
+                    ' The handles are closed, so the next send searches for the device again.
+                    frmMy.MyDeviceDetected = False
 
                 End If
 
@@ -362,8 +370,9 @@ Friend Class frmMain
 
                 ' Register to receive device notifications.
 
-                ' Perform registration.
+                ' Perform registration, releasing the one from an earlier search.
 
+                MyDeviceManagement.StopReceivingDeviceNotifications(DeviceNotificationHandle)
                 Dim Success As Boolean = MyDeviceManagement.RegisterForDeviceNotifications(MyDevicePathName, _
                                                                                            frmMy.Handle, _
                                                                                            HidGuid, _
@@ -497,8 +506,8 @@ Friend Class frmMain
 
 
             ' The button stays disabled until something re-enables it: a failed search, an
-            ' exchange where the unit reports an input report length, or a completed asynchronous
-            ' read.
+            ' exchange without valid handles, an exchange where the unit reports an input report
+            ' length, or a completed asynchronous read.
             cmdOnce.Enabled = False
 
             ReadAndWriteToDevice()
@@ -525,6 +534,7 @@ Friend Class frmMain
                 ' Call StopReceivingDeviceNotifications() to stop receiving notification messages.
 
                 MyDeviceManagement.StopReceivingDeviceNotifications(DeviceNotificationHandle)
+                DeviceNotificationHandle = IntPtr.Zero
 
             End If
 
@@ -753,6 +763,8 @@ Friend Class frmMain
                 lstResults.Items.Add("Configuration of ADMITTO over HID control channel failed.")
                 lstResults.Items.Add("The ADMITTO is maybe configured as a System Keyboard without HID control channel.")
                 lstResults.Items.Add("")
+                ' The send can be tried again.
+                cmdOnce.Enabled = True
 
             End If
             ScrollToBottomOfListBox()

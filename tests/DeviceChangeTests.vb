@@ -44,6 +44,16 @@ Public Class DeviceChangeTests
     End Sub
 
     <Fact>
+    Public Sub RemovalOfAnotherDeviceLeavesTheAdmittoConfigurable()
+        Dim form = Searched()
+
+        SendDeviceChange(form, DeviceManagement.DBT_DEVICEREMOVECOMPLETE, KeyboardLine.Split(" "c)(0))
+        form.cmdOnce.PerformClick()
+
+        Assert.Contains("Parameters sent to ADMITTO:", Results(form))
+    End Sub
+
+    <Fact>
     Public Sub NewVendorIdMakesTheNextSendSearchAgain()
         Dim form = Searched()
 

@@ -25,13 +25,22 @@ Public Class SendTests
     <Theory>
     <InlineData(" 16D0 0819 FF00 0001 9 0", "ADMITTOs control channel deactivated.")>
     <InlineData(" 16D0 0819 FF00 0001 0 9", "ADMITTO doesn't support USB Input report.")>
-    <InlineData(" 16D0 0819 0001 0006 9 9", "Configuration of ADMITTO over HID control channel failed.")>
     Public Sub SendFailsWithItsReason(device As String, reason As String)
         Attach(AdmittoPath & device)
         Dim form = Searched()
         form.cmdOnce.PerformClick()
 
         Assert.Contains(reason, Results(form))
+    End Sub
+
+    <Fact>
+    Public Sub SendToAnAdmittoWorkingAsSystemKeyboardFailsAndCanBeRetried()
+        Attach(AdmittoPath & " 16D0 0819 0001 0006 9 9")
+        Dim form = Searched()
+        form.cmdOnce.PerformClick()
+
+        Assert.Contains("Configuration of ADMITTO over HID control channel failed.", Results(form))
+        Assert.True(form.cmdOnce.Enabled)
     End Sub
 
     <Fact>
