@@ -235,7 +235,7 @@ Friend Class frmMain
             Dim SecurityAttributes As FileIOApiDeclarations.SECURITY_ATTRIBUTES    ' A SECURITY_ATTRIBUTES type for passing to the CreateFile function.
             Dim sGetHidGuid As String   ' The Guid as a string.
             Dim StringToDisplay As String   ' A string to display the contents of the String array.
-            Dim Todd As Int32
+            Dim ProductIdIndex As Int32
             ' Initialize.
             Found = False
             MyDeviceDetected = False
@@ -285,7 +285,7 @@ Friend Class frmMain
                            0, _
                            0)
                     ' The list is cleared on every pass, and the loop ends at the first match, so
-                    ' it holds at most one entry and Todd is 0 at each insert.
+                    ' it holds at most one entry and ProductIdIndex is 0 at each insert.
                     frmMain.DefInstance.cboProductId.Items.Clear()
                     ' ***
                     ' API function: HidD_GetAttributes
@@ -317,26 +317,26 @@ Friend Class frmMain
                                     ' Pads the hex product ID to four digits: Hex(&H819) is "819",
                                     ' so StrDup adds one "0" to give "0819", followed by the type
                                     ' suffix.
-                                    frmMain.DefInstance.cboProductId.Items.Insert(Todd, StrDup(4 - Hex(VALNEMEX_PRODUCT_ID_TYP.PID_HID).Length, "0") & Hex(VALNEMEX_PRODUCT_ID_TYP.PID_HID) & "-HID-ADMITTO")
+                                    frmMain.DefInstance.cboProductId.Items.Insert(ProductIdIndex, StrDup(4 - Hex(VALNEMEX_PRODUCT_ID_TYP.PID_HID).Length, "0") & Hex(VALNEMEX_PRODUCT_ID_TYP.PID_HID) & "-HID-ADMITTO")
                                     lstResults.Items.Add("HID-ADMITTO with HID-Control channel detected:")
                                 ElseIf MyHID.DeviceAttributes.ProductID = VALNEMEX_PRODUCT_ID_TYP.PID_CDC Then
-                                    frmMain.DefInstance.cboProductId.Items.Insert(Todd, StrDup(4 - Hex(VALNEMEX_PRODUCT_ID_TYP.PID_CDC).Length, "0") & Hex(VALNEMEX_PRODUCT_ID_TYP.PID_CDC) & "-CDC-ADMITTO")
+                                    frmMain.DefInstance.cboProductId.Items.Insert(ProductIdIndex, StrDup(4 - Hex(VALNEMEX_PRODUCT_ID_TYP.PID_CDC).Length, "0") & Hex(VALNEMEX_PRODUCT_ID_TYP.PID_CDC) & "-CDC-ADMITTO")
                                     lstResults.Items.Add("CDC-ADMITTO with HID-Control channel detected:")
                                 ElseIf MyHID.DeviceAttributes.ProductID = VALNEMEX_PRODUCT_ID_TYP.PID_CDC_ONLY Then
-                                    frmMain.DefInstance.cboProductId.Items.Insert(Todd, StrDup(4 - Hex(VALNEMEX_PRODUCT_ID_TYP.PID_CDC_ONLY).Length, "0") & Hex(VALNEMEX_PRODUCT_ID_TYP.PID_CDC_ONLY) & "-CDC-ONLY-ADMITTO")
+                                    frmMain.DefInstance.cboProductId.Items.Insert(ProductIdIndex, StrDup(4 - Hex(VALNEMEX_PRODUCT_ID_TYP.PID_CDC_ONLY).Length, "0") & Hex(VALNEMEX_PRODUCT_ID_TYP.PID_CDC_ONLY) & "-CDC-ONLY-ADMITTO")
                                     lstResults.Items.Add("CDC-ADMITTO without HID-Control channel detected:")
                                 ElseIf MyHID.DeviceAttributes.ProductID = VALNEMEX_PRODUCT_ID_TYP.PID_HID_ONLY Then
-                                    frmMain.DefInstance.cboProductId.Items.Insert(Todd, StrDup(4 - Hex(VALNEMEX_PRODUCT_ID_TYP.PID_HID_ONLY).Length, "0") & Hex(VALNEMEX_PRODUCT_ID_TYP.PID_HID_ONLY) & "- ADMITTO ohne Steuerkanal")
+                                    frmMain.DefInstance.cboProductId.Items.Insert(ProductIdIndex, StrDup(4 - Hex(VALNEMEX_PRODUCT_ID_TYP.PID_HID_ONLY).Length, "0") & Hex(VALNEMEX_PRODUCT_ID_TYP.PID_HID_ONLY) & "- ADMITTO ohne Steuerkanal")
                                     lstResults.Items.Add("HID-ADMITTO without HID-Control channel detected:")
                                 Else
-                                    frmMain.DefInstance.cboProductId.Items.Insert(Todd, StrDup(4 - Hex(MyHID.DeviceAttributes.ProductID).Length, "0") & Hex(MyHID.DeviceAttributes.ProductID) & "-kein valnemex-ADMITTO")
+                                    frmMain.DefInstance.cboProductId.Items.Insert(ProductIdIndex, StrDup(4 - Hex(MyHID.DeviceAttributes.ProductID).Length, "0") & Hex(MyHID.DeviceAttributes.ProductID) & "-kein valnemex-ADMITTO")
                                     lstResults.Items.Add("no ADMITTO detected:")
                                 End If
                                 ' The list holds only the entry inserted above, so index 0 is
                                 ' valid here.
                                 frmMain.DefInstance.cboProductId.SelectedIndex = 0
 
-                                Todd = Todd + 1
+                                ProductIdIndex = ProductIdIndex + 1
 
                                 ScrollToBottomOfListBox()
 
@@ -576,7 +576,7 @@ Friend Class frmMain
             Dim StringToDisplay As String   ' A string to display the contents of the Output report
             ' Stores the handles that allow access to the device.
 
-            Dim JTodd As Integer    ' Loop control variable
+            Dim ByteIndex As Integer    ' Loop control variable
             Dim MyByte() As Byte
             Dim MyOutputReportBuffer() As Byte
             Dim InvertSteuerbits As Byte
@@ -702,13 +702,13 @@ Friend Class frmMain
                         ' Display the Output report buffer.
                         lstResults.Items.Add("Output Report Data:")
                         ' The first byte is the report ID
-                        For JTodd = 1 To 8
+                        For ByteIndex = 1 To 8
                             ' Pads a one-digit hex value to two digits: &H3 shows as "03" and &H1F
                             ' as "1F".
-                            If (Len(Hex(MyOutputReportBuffer(JTodd))) < 2) Then
-                                StringToDisplay = "0" & Hex(MyOutputReportBuffer(JTodd))
+                            If (Len(Hex(MyOutputReportBuffer(ByteIndex))) < 2) Then
+                                StringToDisplay = "0" & Hex(MyOutputReportBuffer(ByteIndex))
                             Else
-                                StringToDisplay = Hex(MyOutputReportBuffer(JTodd))
+                                StringToDisplay = Hex(MyOutputReportBuffer(ByteIndex))
                             End If
                             lstResults.Items.Add(" " & StringToDisplay)
 
@@ -1051,7 +1051,7 @@ Friend Class frmMain
     ' Scroll to the bottom of ListBox1.
 
     Private Sub ScrollToBottomOfListBox()
-        Dim ZaehlervariableJTodd As Int32
+        Dim i As Int32
         Try
             ' Select the last item.
 
@@ -1061,7 +1061,7 @@ Friend Class frmMain
             If lstResults.Items.Count > 1000 Then
                 ' When the list passes 1000 items, 800 are removed starting at index 1, keeping
                 ' the first line: 1001 items leave 201.
-                For ZaehlervariableJTodd = 1 To 800
+                For i = 1 To 800
                     lstResults.Items.RemoveAt(1)
                 Next
 
