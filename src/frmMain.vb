@@ -577,9 +577,9 @@ Friend Class frmMain
             ' Stores the handles that allow access to the device.
 
             Dim ByteIndex As Integer    ' Loop control variable
-            Dim MyByte() As Byte
+            Dim MyInputReportBuffer() As Byte
             Dim MyOutputReportBuffer() As Byte
-            Dim InvertSteuerbits As Byte
+            Dim Steuerbits As Byte
             ' Initialize.
 
             Dim Success As Boolean = False
@@ -621,14 +621,14 @@ Friend Class frmMain
 
                     If (CByte(cboBootloader.SelectedIndex) = 0) Then
                             ' bootloader off
-                            InvertSteuerbits = &H0
+                            Steuerbits = &H0
                         Else
                             ' bootloader on
-                            InvertSteuerbits = &H2
+                            Steuerbits = &H2
                         End If
 
                         'HID control channel needs to be enabled everytime, when the CDC control channel was configured over the HID control channel
-                        MyOutputReportBuffer(1) = CType((MyOutputReportBuffer(1)) + InvertSteuerbits, Byte)
+                        MyOutputReportBuffer(1) = CType((MyOutputReportBuffer(1)) + Steuerbits, Byte)
 
                         ' Byte 2 is the baud rate index: 0 for 9600 up to 4 for 115200.
                         MyOutputReportBuffer(2) = CType(cboBaudrate.SelectedIndex, Byte)
@@ -642,50 +642,50 @@ Friend Class frmMain
 
                     If (CByte(cboStopbits.SelectedIndex) = 0) Then
                         ' 1 stop bit
-                        InvertSteuerbits = &H0
+                        Steuerbits = &H0
                     Else
                         ' 2 stopbits
-                        InvertSteuerbits = &H4
+                        Steuerbits = &H4
                     End If
 
-                    MyOutputReportBuffer(3) = CType((MyOutputReportBuffer(3)) + InvertSteuerbits, Byte)
+                    MyOutputReportBuffer(3) = CType((MyOutputReportBuffer(3)) + Steuerbits, Byte)
 
                     If (CByte(cboParity.SelectedIndex) = 0) Then
                         ' kein parity
-                        InvertSteuerbits = &H0
+                        Steuerbits = &H0
 
                         'has parity
                     ElseIf (CByte(cboParity.SelectedIndex) = 1) Then
-                        InvertSteuerbits = &H8
+                        Steuerbits = &H8
                     ElseIf (CByte(cboParity.SelectedIndex) = 2) Then
-                        InvertSteuerbits = &H18
+                        Steuerbits = &H18
                     ElseIf (CByte(cboParity.SelectedIndex) = 3) Then
-                        InvertSteuerbits = &H28
+                        Steuerbits = &H28
                     Else
-                        InvertSteuerbits = &H38
+                        Steuerbits = &H38
                     End If
 
                     ' Byte 3 holds the data bits in bits 0-1, two stop bits in bit 2 and parity in
                     ' bits 3-5. The fields don't overlap, so the sums never carry: 8 data bits, 2
                     ' stop bits and even parity give 3 + &H4 + &H18 = &H1F. The largest value is
                     ' &H3F.
-                    MyOutputReportBuffer(3) = CType((MyOutputReportBuffer(3)) + InvertSteuerbits, Byte)
+                    MyOutputReportBuffer(3) = CType((MyOutputReportBuffer(3)) + Steuerbits, Byte)
 
                     If (CByte(cboIfType.SelectedIndex) = 0) Then
                         ' Beeper deactivated.
-                        InvertSteuerbits = &H0
+                        Steuerbits = &H0
                     Else
-                        InvertSteuerbits = &H1
+                        Steuerbits = &H1
                     End If
 
                     ' Byte 4: bit 0 turns the beeper on.
-                    MyOutputReportBuffer(4) = InvertSteuerbits
+                    MyOutputReportBuffer(4) = Steuerbits
 
                     'This is the language setting for the German vs. English PRIMO version. For the ADMITTO and the power PRIMO
                     'PRO this settings is always german
-                    InvertSteuerbits = CType(cboSprache.SelectedIndex, Byte)
+                    Steuerbits = CType(cboSprache.SelectedIndex, Byte)
                     ' Byte 5 is the language index 0-6, in the order of InitializeDisplay.
-                    MyOutputReportBuffer(5) = InvertSteuerbits
+                    MyOutputReportBuffer(5) = Steuerbits
 
                     ' Bytes 6-8 are always sent as zero.
                     MyOutputReportBuffer(6) = &H0  'unused
@@ -741,7 +741,7 @@ Friend Class frmMain
                     ' Set the InputReportBuffer array to the size required for the longest report.
                     ' The first byte is the report ID
 
-                    ReDim MyByte(MyHID.Capabilities.InputReportByteLength - 1)
+                    ReDim MyInputReportBuffer(MyHID.Capabilities.InputReportByteLength - 1)
 
                     ScrollToBottomOfListBox()
 
