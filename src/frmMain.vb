@@ -226,15 +226,11 @@ Friend Class frmMain
         Try
             ' Holds up to 128 device paths; the search loop never goes past index 127.
             Dim Buffer(127) As String   ' A buffer for storing all or part of the Usage and Vendor page values from class GUID interfaces.
-            Dim DevicePathName As String    ' A String to identify the device.
             Dim Found As Boolean    ' True if the function found the device.
             Dim HidGuid As System.Guid = System.Guid.Empty  ' The HID Guid.
-            Dim i As Integer    ' The number of the string being compared.
             Dim myProductID As Short    ' A myProductID number retrieved by the Form's text box.
             Dim myVendorID As Short     ' A myVendorID number retrieved by the Form's text box.
             Dim SecurityAttributes As FileIOApiDeclarations.SECURITY_ATTRIBUTES    ' A SECURITY_ATTRIBUTES type for passing to the CreateFile function.
-            Dim sGetHidGuid As String   ' The Guid as a string.
-            Dim StringToDisplay As String   ' A string to display the contents of the String array.
             Dim ProductIdIndex As Int32
             ' Initialize.
             Found = False
@@ -256,7 +252,6 @@ Friend Class frmMain
             ' Get the GUID for the HID class.
 
             HidD_GetHidGuid(HidGuid)
-            sGetHidGuid = HidGuid.ToString
 
 
             ' Fill an array with the device path names of all attached HIDs.
@@ -628,7 +623,7 @@ Friend Class frmMain
                         End If
 
                         'HID control channel needs to be enabled everytime, when the CDC control channel was configured over the HID control channel
-                        MyOutputReportBuffer(1) = CType((MyOutputReportBuffer(1)) + Steuerbits, Byte)
+                        MyOutputReportBuffer(1) = MyOutputReportBuffer(1) + Steuerbits
 
                         ' Byte 2 is the baud rate index: 0 for 9600 up to 4 for 115200.
                         MyOutputReportBuffer(2) = CType(cboBaudrate.SelectedIndex, Byte)
@@ -648,7 +643,7 @@ Friend Class frmMain
                         Steuerbits = &H4
                     End If
 
-                    MyOutputReportBuffer(3) = CType((MyOutputReportBuffer(3)) + Steuerbits, Byte)
+                    MyOutputReportBuffer(3) = MyOutputReportBuffer(3) + Steuerbits
 
                     If (CByte(cboParity.SelectedIndex) = 0) Then
                         ' kein parity
@@ -669,7 +664,7 @@ Friend Class frmMain
                     ' bits 3-5. The fields don't overlap, so the sums never carry: 8 data bits, 2
                     ' stop bits and even parity give 3 + &H4 + &H18 = &H1F. The largest value is
                     ' &H3F.
-                    MyOutputReportBuffer(3) = CType((MyOutputReportBuffer(3)) + Steuerbits, Byte)
+                    MyOutputReportBuffer(3) = MyOutputReportBuffer(3) + Steuerbits
 
                     If (CByte(cboIfType.SelectedIndex) = 0) Then
                         ' Beeper deactivated.
@@ -683,9 +678,8 @@ Friend Class frmMain
 
                     'This is the language setting for the German vs. English PRIMO version. For the ADMITTO and the power PRIMO
                     'PRO this settings is always german
-                    Steuerbits = CType(cboSprache.SelectedIndex, Byte)
                     ' Byte 5 is the language index 0-6, in the order of InitializeDisplay.
-                    MyOutputReportBuffer(5) = Steuerbits
+                    MyOutputReportBuffer(5) = CType(cboSprache.SelectedIndex, Byte)
 
                     ' Bytes 6-8 are always sent as zero.
                     MyOutputReportBuffer(6) = &H0  'unused
